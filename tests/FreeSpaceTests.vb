@@ -56,6 +56,12 @@ Public Class FormTests
         GetType(Form).GetMethod("OnMouseWheel", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, {New MouseEventArgs(MouseButtons.None, 0, 0, 0, delta)})
     End Sub
 
+    Private Shared Sub AssertOnlyChecked(items As MenuItem(), i As Integer)
+        For j = 0 To items.Length - 1
+            Assert.Equal(i = j, items(j).Checked)
+        Next
+    End Sub
+
     <Fact>
     Public Sub WatchesTheVolumeInTitleBarAndTooltip()
         Assert.Matches("^" & Regex.Escape("[" & UCase(Volume) & "] Free space: ") & "\d+%$", Form.Text)
@@ -112,9 +118,7 @@ Public Class FormTests
         For i = 0 To items.Length - 1
             items(i).PerformClick()
             Assert.Equal(thresholds(i), Member(Form, "nWarning").GetValue(Form))
-            For j = 0 To items.Length - 1
-                Assert.Equal(i = j, items(j).Checked)
-            Next
+            AssertOnlyChecked(items, i)
         Next
     End Sub
 
@@ -127,9 +131,7 @@ Public Class FormTests
         For i = 0 To items.Length - 1
             items(i).PerformClick()
             Assert.Equal(values(i), Form.Opacity, 3)
-            For j = 0 To items.Length - 1
-                Assert.Equal(i = j, items(j).Checked)
-            Next
+            AssertOnlyChecked(items, i)
         Next
     End Sub
 
