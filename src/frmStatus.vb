@@ -68,8 +68,8 @@ Friend Class frmStatus
                 .Value = .Maximum - CSng(Prop(FreeSpace, Capacity, .Maximum))
                 Me.ToolTip1.SetToolTip(PrgSpace, sUnits)
             End With
-            ' Used 96 > 95 warns. Used exactly 95 does not.
-            If Not bClosed And CInt(100 - pVal) > nWarning Then
+            ' Compares the used share before the title's rounding: used 95.3 > 95 warns, exactly 95 does not.
+            If Not bClosed And 100 - Prop(FreeSpace, Capacity, 100) > nWarning Then
                 bClosed = True
                 objIcon.ShowBalloon("Disk free space warning! [" & sDrive & "]", sUnits, NotifyIconEx.NotifyInfoFlags.WarningIcon, 30000)
             End If

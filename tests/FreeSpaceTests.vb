@@ -7,7 +7,8 @@ Imports System.Text.RegularExpressions
 
 ''' <summary>
 ''' The form as the program starts it. In the test host Command() is the host's own command line,
-''' which Load takes whole as the volume: a folder of that name makes it a readable path.
+''' which Load takes whole as the volume: a small tmpfs mounted on a folder of that name (as root)
+''' makes it a volume of 1000 pages with 950 used, exactly the default threshold of 95%.
 ''' </summary>
 Public Class FormTests
     Implements IDisposable
@@ -17,6 +18,8 @@ Public Class FormTests
 
     Public Sub New()
         IO.Directory.CreateDirectory(Volume)
+        ProgramTests.Run("mount", "-t tmpfs -o size=4000k tmpfs ""./" & Volume & """")
+        Fill(950)
         Form = New frmStatus()
         Form.Show()
         Pump(100)
@@ -24,6 +27,7 @@ Public Class FormTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Dispose()
+        ProgramTests.Run("umount", """./" & Volume & """")
         IO.Directory.Delete(Volume)
     End Sub
 
@@ -33,6 +37,10 @@ Public Class FormTests
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop
+    End Sub
+
+    Private Sub Fill(pages As Integer)
+        IO.File.WriteAllBytes(IO.Path.Combine(Volume, "used"), New Byte(pages * 4096 - 1) {})
     End Sub
 
     Private Shared Function Member(o As Object, name As String) As FieldInfo
@@ -91,7 +99,7 @@ Public Class FormTests
 
     <Fact>
     Public Sub WarnsOnceWhenUsedShareIsAboveThreshold()
-        Member(Form, "nWarning").SetValue(Form, Used - 1)
+        Fill(953) ' 95.3% used: above the default 95, though the title rounds it to 5% free
         Pump(700)
         Assert.Equal("Disk free space warning! [" & Volume & "]", Tray.BalloonTipTitle)
         Assert.Equal(Form.ToolTip1.GetToolTip(Form.PrgSpace), Tray.BalloonTipText)
@@ -104,7 +112,6 @@ Public Class FormTests
 
     <Fact>
     Public Sub NoWarningAtExactlyTheThreshold()
-        Member(Form, "nWarning").SetValue(Form, Used)
         Pump(700)
         Assert.True(String.IsNullOrEmpty(Tray.BalloonTipTitle))
     End Sub
@@ -197,7 +204,7 @@ Public Class ProgramTests
         Return Process.Start(New ProcessStartInfo("mono", "FreeSpace.exe " & args) With {.UseShellExecute = False})
     End Function
 
-    Private Shared Function Run(file As String, args As String) As String
+    Friend Shared Function Run(file As String, args As String) As String
         Using p = Process.Start(New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             Dim output = p.StandardOutput.ReadToEndAsync()
             If Not p.WaitForExit(30000) Then p.Kill()
