@@ -28,7 +28,7 @@ Partial Class frmStatus
     Friend WithEvents mnuOpacity80 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuWarning85 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuOpacity40 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuExit As System.Windows.Forms.MenuItem
     Friend WithEvents mnuOpacity10 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuWarning100 As System.Windows.Forms.MenuItem
 	'NOTE: The following procedure is required by the Windows Form Designer
@@ -56,7 +56,7 @@ Partial Class frmStatus
 		Me.mnuWarning85 = New System.Windows.Forms.MenuItem
 		Me.mnuWarning80 = New System.Windows.Forms.MenuItem
 		Me.mnuWarning50 = New System.Windows.Forms.MenuItem
-		Me.MenuItem1 = New System.Windows.Forms.MenuItem
+		Me.mnuExit = New System.Windows.Forms.MenuItem
 		Me.mnuAbout = New System.Windows.Forms.MenuItem
 		Me.SuspendLayout()
 		'
@@ -77,7 +77,7 @@ Partial Class frmStatus
 		'
 		'ContextMenu1
 		'
-		Me.ContextMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuOpacity, Me.mnuWarning, Me.mnuAbout, Me.MenuItem1})
+		Me.ContextMenu1.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuOpacity, Me.mnuWarning, Me.mnuAbout, Me.mnuExit})
 		'
 		'mnuOpacity
 		'
@@ -153,12 +153,12 @@ Partial Class frmStatus
 		Me.mnuWarning50.Index = 5
 		Me.mnuWarning50.Text = "50%"
 		'
-		'MenuItem1
+		'mnuExit
 		'
-		Me.MenuItem1.DefaultItem = True
-		Me.MenuItem1.Index = 3
-		Me.MenuItem1.Shortcut = System.Windows.Forms.Shortcut.AltF4
-		Me.MenuItem1.Text = "Exit"
+		Me.mnuExit.DefaultItem = True
+		Me.mnuExit.Index = 3
+		Me.mnuExit.Shortcut = System.Windows.Forms.Shortcut.AltF4
+		Me.mnuExit.Text = "Exit"
 		'
 		'mnuAbout
 		'

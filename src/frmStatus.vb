@@ -18,7 +18,7 @@ Friend Class frmStatus
     ''' Set once the balloon has shown and never reset, so the warning appears at most once per run,
     ''' even if the threshold changes.
     ''' </summary>
-    Private bClosed As Boolean
+    Private bWarned As Boolean
 
     Public Sub New()
         MyBase.New()
@@ -53,12 +53,12 @@ Friend Class frmStatus
 	Private Sub tmrRefresh_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tmrRefresh.Tick
 		Dim FreeSpace, Capacity As Long
 		Dim Ret, pVal As Integer
-		Dim laFreeSpace As Long
+		Dim TotalFreeSpace As Long
 		Dim sUnits As String
 
 		' FreeSpace gets the bytes free to the calling user, which can be less than the drive's
 		' total free space. Ret is nonzero on success.
-		Ret = SHGetDiskFreeSpace(sDrive, FreeSpace, Capacity, laFreeSpace)
+		Ret = SHGetDiskFreeSpace(sDrive, FreeSpace, Capacity, TotalFreeSpace)
 		If Ret Then
             pVal = Prop(FreeSpace, Capacity, 100)
             Me.Text = "[" & UCase(sDrive) & "] Free space: " & pVal & "%"
@@ -69,8 +69,8 @@ Friend Class frmStatus
                 Me.ToolTip1.SetToolTip(PrgSpace, sUnits)
             End With
             ' Compares the used share before the title's rounding: used 95.3 > 95 warns, exactly 95 does not.
-            If Not bClosed And 100 - Prop(FreeSpace, Capacity, 100) > nWarning Then
-                bClosed = True
+            If Not bWarned And 100 - Prop(FreeSpace, Capacity, 100) > nWarning Then
+                bWarned = True
                 objIcon.ShowBalloon("Disk free space warning! [" & sDrive & "]", sUnits, NotifyIconEx.NotifyInfoFlags.WarningIcon, 30000)
             End If
         Else
@@ -133,7 +133,7 @@ Friend Class frmStatus
         Me.Hide()
         e.Cancel = True
     End Sub
-    Private Sub MenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem1.Click
+    Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuExit.Click
         End
     End Sub
     ''' <summary>
