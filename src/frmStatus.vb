@@ -65,7 +65,7 @@ Friend Class frmStatus
 			sUnits = "Free space: " & PrettyBytes(FreeSpace) & " - Capacity: " & PrettyBytes(Capacity)
             With PrgSpace
                 ' The bar shows the used share. With Maximum 100 and 25% free, Value is 75.
-                .Value = .Maximum - CSng(Prop(FreeSpace, Capacity, .Maximum))
+                .Value = .Maximum - Prop(FreeSpace, Capacity, .Maximum)
                 Me.ToolTip1.SetToolTip(PrgSpace, sUnits)
             End With
             ' Compares the used share before the title's rounding: used 95.3 > 95 warns, exactly 95 does not.
